@@ -22,8 +22,12 @@ Public Class LicenceTests
         CType(frm.Controls.Find(button, True)(0), Button).PerformClick()
     End Sub
 
+    Private Function Rows(ByVal frm As frmLicence) As DataView
+        Return CType(frm.Controls.Find("grdLicence", True)(0), DataGridView).DataSource
+    End Function
+
     Private Sub DeleteRow(ByVal frm As frmLicence, ByVal pcName As String)
-        Dim view As DataView = CType(frm.Controls.Find("grdLicence", True)(0), DataGridView).DataSource
+        Dim view As DataView = Rows(frm)
         For i As Integer = 0 To view.Count - 1
             If view(i)("licence_pc_name").ToString() = pcName Then frm.BindingContext(view).Position = i
         Next
@@ -33,9 +37,8 @@ Public Class LicenceTests
     <Theory, InlineData("en", "Authorization"), InlineData("sc", "授权信息"), InlineData("xx", "授權資訊")>
     Public Sub ShowsLicenceRowsAndTitleOfItsLanguage(ByVal lang As String, ByVal title As String)
         Dim frm = OpenDialog(lang)
-        Dim view As DataView = CType(frm.Controls.Find("grdLicence", True)(0), DataGridView).DataSource
         Assert.Equal(title, frm.Text)
-        Assert.Equal({"PC-A", "PC-B"}, view.Cast(Of DataRowView).Select(Function(r) r("licence_pc_name").ToString()).OrderBy(Function(s) s).ToArray())
+        Assert.Equal({"PC-A", "PC-B"}, Rows(frm).Cast(Of DataRowView).Select(Function(r) r("licence_pc_name").ToString()).OrderBy(Function(s) s).ToArray())
         frm.Close()
     End Sub
 

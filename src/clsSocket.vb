@@ -105,11 +105,9 @@ Public Class clsSocket
     ''' <param name="ar">非同步操作狀態</param>
     ''' <remarks></remarks>
     Private Sub DoAccept(ByVal ar As IAsyncResult)
-        Dim sBuilder As StringBuilder = New StringBuilder()
         Dim iAvailableByte As Int32
         Dim bReceiveByte() As Byte
         Dim sClientData As String
-        Dim bConnect As Boolean = False
         '檢查是否已連線
         If Me.isConnected = False Then Return
         ' Get the listener that handles the client request.

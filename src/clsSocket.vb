@@ -114,7 +114,7 @@ Public Class clsSocket
         Dim listener As TcpListener
         Dim client As TcpClient
         Try
-            listener = CType(ar.AsyncState, System.Net.Sockets.TcpListener)
+            listener = CType(ar.AsyncState, TcpListener)
             client = listener.EndAcceptTcpClient(ar)
             client.ReceiveTimeout = 5000     '設定逾時為五秒
         Catch ex As ObjectDisposedException
@@ -163,7 +163,7 @@ Public Class clsSocket
     ''' <returns>是否成功</returns>
     ''' <remarks></remarks>
     Public Function SendData(ByVal txt As String, ByVal remoteAddress As String) As Boolean
-        Dim client As Object = New TcpClient()
+        Dim client As TcpClient = New TcpClient()
         Dim remoteIP As IPAddress = IPAddress.Any
         Dim isIP As Boolean = IPAddress.TryParse(remoteAddress, remoteIP)
         Dim msg() As Byte

@@ -194,19 +194,19 @@ Public Class clsSocket
     ''' <returns>MAC Address數組logmacaddress()[0] - Type; logmacaddress()[1] - Description; logmacaddress()[2] - guid; logmacaddress()[3] - MACAddresss; logmacaddress()[4] - PNPID</returns>
     ''' <remarks></remarks>
     Private Function getMacAddress() As ArrayList
-        Dim mgrobjDate As ManagementObjectSearcher         '資料列
+        Dim mgrobjSearcher As ManagementObjectSearcher     '資料列
         Dim mgrobj As ManagementObjectCollection    '字段
         Dim comp As System.Management.ManagementObject     '迴圈記數
         Dim aloMacAddress As New ArrayList
-        mgrobjDate = New ManagementObjectSearcher("SELECT * FROM Win32_NetworkAdapter WHERE  Manufacturer != 'Microsoft' AND NOT PNPDeviceID LIKE 'ROOT\\%'")
-        mgrobj = mgrobjDate.Get
+        mgrobjSearcher = New ManagementObjectSearcher("SELECT * FROM Win32_NetworkAdapter WHERE  Manufacturer != 'Microsoft' AND NOT PNPDeviceID LIKE 'ROOT\\%'")
+        mgrobj = mgrobjSearcher.Get
         If mgrobj.Count > 0 Then        '如有值
             For Each comp In mgrobj
                 aloMacAddress.Add(New Object() {comp("AdapterType"), comp("Description"), comp("GUID"), comp("MACAddress"), comp("PNPDeviceID")})
             Next
         End If
-        mgrobjDate.Dispose()
-        mgrobjDate = Nothing
+        mgrobjSearcher.Dispose()
+        mgrobjSearcher = Nothing
         Return aloMacAddress
     End Function
     ''' <summary>

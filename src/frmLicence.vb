@@ -37,7 +37,7 @@ Public Class frmLicence
 
     Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
         If Me.grdLicence.DataSource IsNot Nothing Then
-            With Me.grdLicence.DataSource.Item(me.BindingContext(grdLicence.DataSource).Position)
+            With Me.grdLicence.DataSource.Item(Me.BindingContext(grdLicence.DataSource).Position)
                 If Convert.ToBoolean(.item("licence_login_status")) Then
                     Select Case msLang
                         Case "tc"

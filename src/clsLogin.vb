@@ -2,13 +2,12 @@ Imports System.Windows.Forms
 
 Public Class clsLogin
 
-    Private msLang As String            '語言
-    Private miGuard As Integer          '有密碼保護
     Private clsEL As New DLL_Error_Log.clsErrorLog
 
+    ''' <summary>
+    ''' 語言與密碼保護由呼叫者傳入；目前的工作不需要它們
+    ''' </summary>
     Public Sub New(ByVal psLang As String, ByVal piGuard As Integer)
-        msLang = psLang
-        miGuard = piGuard
     End Sub
     ''' <summary>
     ''' 將授權資料填入表格
